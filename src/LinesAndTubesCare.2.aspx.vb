@@ -1,7 +1,7 @@
 Imports System.Data
 Imports System.Web
 Imports System.Web.Services
-Imports Cylaza.Mediware.CAS
+Imports Cylaza.Sysatro.CAS
 
 Partial Class NS_LinesAndTubesCare
     Inherits System.Web.UI.Page

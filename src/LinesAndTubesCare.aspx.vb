@@ -6,7 +6,7 @@ Imports System.Web
 Imports System.Web.UI.HtmlControls
 Imports System.Web.Script.Serialization
 Imports System.Text
-Imports Cylaza.Mediware.CAS.Domain
+Imports Cylaza.Sysatro.CAS.Domain
 
 Partial Public Class NS_LinesAndTubesCare
     Inherits System.Web.UI.Page
@@ -22,6 +22,18 @@ Partial Public Class NS_LinesAndTubesCare
     Protected WithEvents hidNewMode As Global.System.Web.UI.WebControls.HiddenField
     Protected WithEvents hidSelectedNode As Global.System.Web.UI.WebControls.HiddenField
     Protected WithEvents hidSelectedText As Global.System.Web.UI.WebControls.HiddenField
+    Protected WithEvents ScriptManager1 As Global.System.Web.UI.ScriptManager
+    Protected WithEvents divLoadMessage As Global.System.Web.UI.UpdateProgress
+    Protected WithEvents hidLoadSignficdata As Global.System.Web.UI.HtmlControls.HtmlInputHidden
+    Protected WithEvents Panel1 As Global.System.Web.UI.WebControls.Panel
+    Protected WithEvents UpdatePanel1 As Global.System.Web.UI.UpdatePanel
+    Protected WithEvents LinesAndTubesCare As Global.System.Web.UI.HtmlControls.HtmlForm
+    Protected WithEvents divSearch As Global.System.Web.UI.HtmlControls.HtmlGenericControl
+    Protected WithEvents btn_Search As Global.System.Web.UI.WebControls.Button
+    Protected WithEvents rptr_History As Global.System.Web.UI.WebControls.Repeater
+    Protected WithEvents btNew As Global.System.Web.UI.HtmlControls.HtmlInputButton
+    Protected WithEvents btnReload As Global.System.Web.UI.HtmlControls.HtmlInputButton
+    Protected WithEvents btnCancel As Global.System.Web.UI.HtmlControls.HtmlInputButton
 
     ''' <summary>
     ''' Builds the peripheral line form from the rows GetLeftHeadlines returns for the selected text

@@ -4,7 +4,7 @@ Imports System.IO
 Imports System.Web
 Imports System.Web.UI
 Imports System.Web.UI.WebControls
-Imports Cylaza.Mediware.CAS.Domain
+Imports Cylaza.Sysatro.CAS.Domain
 Imports System.Text
 Imports System.Web.UI.HtmlControls
 #End Region

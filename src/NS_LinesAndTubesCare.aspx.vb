@@ -270,19 +270,19 @@ Partial Public Class NS_LinesAndTubesCare
 
                     ElseIf rowheader("LTC_SUBDESC").ToString = "Placement confirmed by" Then
                         strDiv.AppendLine("<label style='display: inline-block; margin-bottom:3px;width: 50%;'>")
-                        strDiv.AppendLine("<input type='checkbox' value='5F' id='chk_5F' style='margin-right:5px; '>Auscultation</label>")
+                        strDiv.AppendLine("<input type='checkbox' value='5F' id='chk_Auscultation' style='margin-right:5px; '>Auscultation</label>")
 
                         strDiv.AppendLine("<label style='display: inline-block; margin-bottom:3px;width: 49%;'>")
-                        strDiv.AppendLine("<input type='checkbox' value='6F' id='chk_6F' style='margin-right:5px; '>Chest X ray</label>")
+                        strDiv.AppendLine("<input type='checkbox' value='6F' id='chk_ChestXray' style='margin-right:5px; '>Chest X ray</label>")
 
                         strDiv.AppendLine("<label style='display: inline-block; margin-bottom:3px;width: 50%;'>")
-                        strDiv.AppendLine("<input type='checkbox' value='8F' id='chk_8F' style='margin-right:5px; '>Capnography</label>")
+                        strDiv.AppendLine("<input type='checkbox' value='8F' id='chk_Capnography' style='margin-right:5px; '>Capnography</label>")
 
                         strDiv.AppendLine("<label style='display: inline-block; margin-bottom:3px;width: 49%;'>")
-                        strDiv.AppendLine("<input type='checkbox' value='10F' id='chk_10F' style='margin-right:5px; '>Bilateral Chest movement</label>")
+                        strDiv.AppendLine("<input type='checkbox' value='10F' id='chk_BilatChestMvmt' style='margin-right:5px; '>Bilateral Chest movement</label>")
 
                         strDiv.AppendLine("<label style='display: inline-block; margin-bottom:3px;width: 50%;'>")
-                        strDiv.AppendLine("<input type='checkbox' value='12F' id='chk_12F' style='margin-right:5px; '>O2 saturation </label>")
+                        strDiv.AppendLine("<input type='checkbox' value='12F' id='chk_O2Saturation' style='margin-right:5px; '>O2 saturation </label>")
 
 
                     ElseIf rowheader("LTC_SUBDESC").ToString = "Care" Then

@@ -1,6 +1,6 @@
 Imports System.Drawing
 Imports System.Text
-Imports Cylaza.Mediware.CAS.Domain
+Imports Cylaza.Sysatro.CAS.Domain
 Imports System.Web.UI
 
 

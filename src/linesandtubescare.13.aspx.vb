@@ -22,8 +22,8 @@ Partial Public Class NS_LinesAndTubesCare
     <System.Web.Services.WebMethod()> _
     Public Shared Function SaveNasoOrogastricTube(ByVal paramData As System.Collections.Generic.Dictionary(Of String, String)) As System.Collections.Generic.Dictionary(Of String, String)
         Dim dtResult As New Dictionary(Of String, String)
-        Dim NasoOrogastricTubeDet As New Cylaza.Mediware.CAS.Core.NasoOrogastricTubeDto
-        Dim oLnT As New Cylaza.Mediware.CAS.Domain.LinesAndTubesCareBLL
+        Dim NasoOrogastricTubeDet As New Cylaza.Sysatro.CAS.Core.NasoOrogastricTubeDto
+        Dim oLnT As New Cylaza.Sysatro.CAS.Domain.LinesAndTubesCareBLL
         Dim gFun As New GenFunction
         Dim strFormSlNo As String = "", strLnCSlNo As String = ""
         Dim strFormName As String = ""
@@ -124,7 +124,7 @@ Partial Public Class NS_LinesAndTubesCare
                 strFormSlNo = paramData("FormSlno")
                 strLnCSlNo = paramData("LcnSlno")
 
-                Dim gIPd As New Cylaza.Mediware.CAS.Domain.InPatientBLL
+                Dim gIPd As New Cylaza.Sysatro.CAS.Domain.InPatientBLL
                 Dim dtBed As New DataTable
 
                 dtBed = gIPd.GetPatientBedCode(paramData("IpNo"))
@@ -159,7 +159,7 @@ Partial Public Class NS_LinesAndTubesCare
         Dim dtHeadlines As New DataTable
         Dim dtReqDetails As New DataTable
         Dim qryStr As String = ""
-        Dim oLnT As New Cylaza.Mediware.CAS.Domain.LinesAndTubesCareBLL
+        Dim oLnT As New Cylaza.Sysatro.CAS.Domain.LinesAndTubesCareBLL
         Try
             sb.Append("")
             DivFormView.InnerHtml = ""
@@ -244,9 +244,9 @@ Partial Public Class NS_LinesAndTubesCare
                         sb.AppendLine("<label style='display: inline-block; margin-bottom:3px;width: 49%;'>")
                         sb.AppendLine("<input type='checkbox' id='chk_Secured' style='margin-right:5px; '>Secured</label><br>")
                         sb.AppendLine("<label style='display: inline-block; margin-bottom:3px;width: 50%;'>")
-                        sb.AppendLine("<input type='checkbox' id='chk_Continuous Drainage' style='margin-right:5px; '>Continuous Drainage</label>")
+                        sb.AppendLine("<input type='checkbox' id='chk_ContinuousDrainage' style='margin-right:5px; '>Continuous Drainage</label>")
                         sb.AppendLine("<label style='display: inline-block; margin-bottom:3px;width: 49%;'>")
-                        sb.AppendLine("<input type='checkbox' id='chk_Adhesive changed' style='margin-right:5px; '>Adhesive changed</label>")
+                        sb.AppendLine("<input type='checkbox' id='chk_AdhesiveChanged' style='margin-right:5px; '>Adhesive changed</label>")
                         sb.AppendLine("<label style='display: inline-block; margin-bottom:3px;width: 50%;'>")
                         sb.AppendLine("<input type='checkbox' id='chk_Removed' style='margin-right:5px; '>Removed</label>")
                     ElseIf dr("LTC_SUBDESC").ToString() = "Other" Then

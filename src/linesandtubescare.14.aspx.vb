@@ -1,4 +1,4 @@
-Imports Cylaza.Mediware.CAS.Domain
+Imports Cylaza.Sysatro.CAS.Domain
 Imports System.Web.Services
 Imports System.Web.Script.Serialization
 Partial Class NS_LinesAndTubesCare
@@ -16,7 +16,7 @@ Partial Class NS_LinesAndTubesCare
         Dim dtTempActivity As New DataTable
         Dim dtTempDrainTubes As New DataTable
         Dim strDrainTubeType As String = ""
-        Dim objTube As New Cylaza.Mediware.CAS.Domain.LinesAndTubesCareBLL
+        Dim objTube As New Cylaza.Sysatro.CAS.Domain.LinesAndTubesCareBLL
         Try
             str.Append("")
             ' Clearing first means an empty result, or a failure before the table is finished,

@@ -13,7 +13,7 @@ Partial Class NS_LinesAndTubesCare
     ''' </summary>
     Protected Sub rptr_History_ItemCommand(ByVal source As Object, ByVal e As System.Web.UI.WebControls.RepeaterCommandEventArgs) Handles rptr_History.ItemCommand
         Dim strSerialNo As String = ""
-        Dim objBLL As New Cylaza.Mediware.CAS.Domain.LinesAndTubesCareBLL()
+        Dim objBLL As New Cylaza.Sysatro.CAS.Domain.LinesAndTubesCareBLL()
         Try
             Select Case e.CommandName
                 Case "EditRow"
@@ -142,6 +142,66 @@ Partial Class NS_LinesAndTubesCare
         Catch ex As Exception
             ' Errors are logged and not rethrown, so the calling command goes on with a partly
             ' filled form.
+            _genFun.AddToLogFile("Method Name : " & System.Reflection.MethodInfo.GetCurrentMethod().Name & " , Exception Name: " & ex.Message & " Exception Path : " & Request.RawUrl & " Exception Source : " & ex.Source, ex, "", "")
+        End Try
+    End Sub
+
+    ''' <summary>
+    ''' Draws the empty form of the given type code for the selected activity, as LoadForms loads a
+    ''' saved one. An unmatched code draws nothing.
+    ''' </summary>
+    Public Sub DisplayFormControls(FormName As String)
+        Try
+            If FormName = "PL" Then
+                Create_PeripheralLine()
+            ElseIf FormName = "CVL" Then
+                Create_CentralVenousLine()
+            ElseIf FormName = "AL" Then
+                Create_ArterialLine()
+            ElseIf FormName = "NOT" Then
+                Create_NasoOrogastricTube()
+            ElseIf FormName = "UC" Then
+                Create_UrinaryCathetral()
+            ElseIf FormName = "DT" Then
+                Create_DrainsTubes()
+            ElseIf FormName = "ETC" Then
+                Create_EndotrachealTubeCare()
+            End If
+        Catch ex As Exception
+            _genFun.AddToLogFile("Method Name : " & System.Reflection.MethodInfo.GetCurrentMethod().Name & " , Exception Name: " & ex.Message & " Exception Path : " & Request.RawUrl & " Exception Source : " & ex.Source, ex, "", "")
+        End Try
+    End Sub
+
+    ''' <summary>
+    ''' Fills the activity list with the activities of the selected type code; the first one is
+    ''' selected.
+    ''' </summary>
+    Public Sub FillActivity(FormText As String, FormName As String)
+        Dim objBLL As New Cylaza.Sysatro.CAS.Domain.LinesAndTubesCareBLL()
+        Try
+            Me.ddlActivity.DataSource = objBLL.GetActivityList(FormName)
+            Me.ddlActivity.DataTextField = "ActivityName"
+            Me.ddlActivity.DataValueField = "ActivityCode"
+            Me.ddlActivity.DataBind()
+        Catch ex As Exception
+            _genFun.AddToLogFile("Method Name : " & System.Reflection.MethodInfo.GetCurrentMethod().Name & " , Exception Name: " & ex.Message & " Exception Path : " & Request.RawUrl & " Exception Source : " & ex.Source, ex, "", "")
+        End Try
+    End Sub
+
+    ''' <summary>
+    ''' Lists the previous entries of the selected type code for the patient between the search
+    ''' dates (today when a date is missing).
+    ''' </summary>
+    Public Sub LoadHistory()
+        Dim objBLL As New Cylaza.Sysatro.CAS.Domain.LinesAndTubesCareBLL()
+        Dim objGen As New GenFunction
+        Dim FromDate As DateTime = DateTime.Today, ToDate As DateTime = DateTime.Today
+        Try
+            objGen.ConvertToDate(Me.txt_fromDate.Value.Trim(), FromDate, "dd/MM/yyyy")
+            objGen.ConvertToDate(Me.txt_toDate.Value.Trim(), ToDate, "dd/MM/yyyy")
+            Me.rptr_History.DataSource = objBLL.GetHistory(Me.hidSelectedNode.Value, Request("Pt_No"), Request("IpNo"), FromDate, ToDate)
+            Me.rptr_History.DataBind()
+        Catch ex As Exception
             _genFun.AddToLogFile("Method Name : " & System.Reflection.MethodInfo.GetCurrentMethod().Name & " , Exception Name: " & ex.Message & " Exception Path : " & Request.RawUrl & " Exception Source : " & ex.Source, ex, "", "")
         End Try
     End Sub
