@@ -206,4 +206,14 @@ Partial Class NS_LinesAndTubesCare
         End Try
     End Sub
 
+    ''' <summary>
+    ''' Mono's CssStyleCollection.Remove changes the collection but not the style attribute it came
+    ''' from; writing the collection back lets the panels' Remove("display") calls show them.
+    ''' </summary>
+    Protected Sub Page_PreRender(ByVal sender As Object, ByVal e As System.EventArgs) Handles Me.PreRender
+        For Each panel As HtmlGenericControl In {DivActivity, DivFormView, DivPrevious}
+            panel.Attributes("style") = panel.Attributes.CssStyle.Value
+        Next
+    End Sub
+
 End Class
