@@ -207,9 +207,17 @@ Partial Class NS_LinesAndTubesCare
     End Sub
 
     ''' <summary>
-    ''' Mono's CssStyleCollection.Remove changes the collection but not the style attribute it came
-    ''' from; writing the collection back lets the panels' Remove("display") calls show them.
+    ''' Mono's CssStyleCollection keeps the style it was made with, the markup's, when view state
+    ''' loads, and its Remove changes the collection but not the style attribute. The panels'
+    ''' collections are set from the loaded style here and written back before rendering, so that
+    ''' their Remove("display") calls show them.
     ''' </summary>
+    Protected Sub Page_Load(ByVal sender As Object, ByVal e As System.EventArgs) Handles Me.Load
+        For Each panel As HtmlGenericControl In {DivActivity, DivFormView, DivPrevious}
+            panel.Attributes.CssStyle.Value = panel.Attributes("style")
+        Next
+    End Sub
+
     Protected Sub Page_PreRender(ByVal sender As Object, ByVal e As System.EventArgs) Handles Me.PreRender
         For Each panel As HtmlGenericControl In {DivActivity, DivFormView, DivPrevious}
             panel.Attributes("style") = panel.Attributes.CssStyle.Value

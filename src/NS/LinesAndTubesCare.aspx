@@ -206,6 +206,10 @@
             $('#ddl_Type').val($('#ddl_Type').attr('data-showType'));
         }
 
+        // A message stays until the next postback.
+        $(function () {
+            Sys.WebForms.PageRequestManager.getInstance().add_beginRequest(function () { $('#divErrorMessage').hide(); });
+        });
         $(document).on('click', '#btnNew', function () { $('#btNew').trigger('click'); });
         $(document).on('click', '#btnPreview', PreviousClick);
         // The VIP score follows the phlebitis score chosen.
@@ -256,8 +260,8 @@
             }).done(function (result) {
                 var status = result.d ? result.d.STATUS : '';
                 if (status == '0') {
-                    ShowError('Information', 'Saved.');
                     PreviousClick();
+                    ShowError('Information', 'Saved.');
                 } else {
                     ShowError('Warning', SaveMessages[status] || status || 'Not saved.');
                 }
@@ -536,13 +540,9 @@
                                             <td style="display: none;">
                                                 <%# Container.DataItem("FormSlno") %>
                                             </td>
-                                            <td style="display: none;" id="tdLcnSlno" runat="server">
-                                                <%# Container.DataItem("LCN_SLNO") %>
-                                            </td>
+                                            <td style="display: none;" id="tdLcnSlno" runat="server"><%# Container.DataItem("LCN_SLNO") %></td>
                                             <td id="tdActivity" runat="server" style="text-overflow: ellipsis;" title='<%# Container.DataItem("Activity") %>'
-                                                nowrap>
-                                                <%# Container.DataItem("Activity") %>
-                                            </td>
+                                                nowrap><%# Container.DataItem("Activity") %></td>
                                             <td style="text-overflow: ellipsis;" title='<%# Container.DataItem("ActivityDate") %>'
                                                 nowrap>
                                                 <%# Container.DataItem("ActivityDate") %>
