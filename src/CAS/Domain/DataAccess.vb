@@ -6,8 +6,10 @@ Namespace Cylaza.Sysatro.CAS.Domain
     ''' <summary>The PostgreSQL connection of the domain classes (connection string LinesAndTubesCare).</summary>
     Friend NotInheritable Class DataAccess
 
+        Private Shared ReadOnly ConnectionString As String = ConfigurationManager.ConnectionStrings("LinesAndTubesCare").ConnectionString
+
         Public Shared Function Open() As NpgsqlConnection
-            Dim con As New NpgsqlConnection(ConfigurationManager.ConnectionStrings("LinesAndTubesCare").ConnectionString)
+            Dim con As New NpgsqlConnection(ConnectionString)
             con.Open()
             Return con
         End Function
