@@ -26,7 +26,9 @@ build() {
     mkdir -p src/Script/Jquery/Dropdown src/JS src/CSS
     cp node_modules/jquery/dist/jquery.js src/Script/Jquery/jquery-1.10.2.js
     cp node_modules/chosen-js/chosen.jquery.js node_modules/chosen-js/chosen.css node_modules/chosen-js/chosen-sprite*.png src/Script/Jquery/Dropdown/
-    cp node_modules/jquery-datetimepicker/build/jquery.datetimepicker.full.js src/JS/DateTimePicker.js
+    # The picker with the date formatter it names as a dependency (its own bundled copy misreads 12-hour times).
+    cat node_modules/php-date-formatter/js/php-date-formatter.js node_modules/jquery-mousewheel/jquery.mousewheel.js \
+        node_modules/jquery-datetimepicker/build/jquery.datetimepicker.min.js >src/JS/DateTimePicker.js
     cp node_modules/jquery-datetimepicker/build/jquery.datetimepicker.min.css src/CSS/jquery.datetimepicker.css
 }
 
