@@ -33,15 +33,15 @@ build() {
 }
 
 database() {
-    pg_ctlcluster 15 main start 2>/dev/null || true
+    pg_ctlcluster 15 main start >/dev/null 2>&1 || true
     until pg_isready -q -h 127.0.0.1; do sleep 1; done
     local fresh=$1
-    su postgres -c "psql -qtAc \"SELECT 1 FROM pg_roles WHERE rolname = 'ltc'\"" | grep -q 1 ||
+    [ "$(su postgres -c "psql -qtAc \"SELECT 1 FROM pg_roles WHERE rolname = 'ltc'\"")" = 1 ] ||
         su postgres -c "psql -qc \"CREATE ROLE ltc LOGIN PASSWORD 'ltc'\""
     if [ "$fresh" = yes ]; then
         su postgres -c "dropdb --if-exists linesandtubes"
     fi
-    if ! su postgres -c "psql -qtAc \"SELECT 1 FROM pg_database WHERE datname = 'linesandtubes'\"" | grep -q 1; then
+    if [ "$(su postgres -c "psql -qtAc \"SELECT 1 FROM pg_database WHERE datname = 'linesandtubes'\"")" != 1 ]; then
         su postgres -c "createdb -O ltc linesandtubes"
         for f in schema seed; do
             PGPASSWORD=ltc psql -q -h 127.0.0.1 -U ltc -d linesandtubes -v ON_ERROR_STOP=1 -f "src/App_Data/$f.sql"
