@@ -57,7 +57,7 @@ Partial Public Class NS_LinesAndTubesCare
 
                 'Get Last Record
                 Dim ActivityDates As New DataTable
-                If paramData("_Activity") <> "A" Then
+                If paramData("_Activity") <> "A" And .DateRqd = "Y" Then
 
                     ActivityDates = UrinaryBLL.GetActivityDates("UC", paramData("LcnSlno"))
                     If ActivityDates.Rows.Count > 0 Then

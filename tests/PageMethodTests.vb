@@ -52,6 +52,15 @@ Public Class PageMethodTests
         Assert.Equal({k.First, "M", "D", "R"}, k.History(patient).Rows.Cast(Of DataRow).Select(Function(r) k.Get(r("FormSlno").ToString(), "").Rows(0)(k.Prefix & "C_ACTIVITY").ToString()))
     End Sub
 
+    <Theory, MemberData(NameOf(Kind.Nodes), MemberType:=GetType(Kind))>
+    Public Sub FollowUpWithoutActivityDateIsSavedUndated(ByVal Node As String)
+        Dim k As Kind = Kind.All(Node), patient As String = Kind.NewPatient()
+        k.Save(k.Params(patient, k.First, Kind.Stamp(DateTime.Now.AddHours(-1))))
+        Dim line As String = k.History(patient).Rows(0)("LCN_SLNO").ToString()
+        Assert.Equal("0", k.Save(k.Params(patient, "M", "", line))("STATUS"))
+        Assert.Equal(2, k.History(patient).Rows.Count)
+    End Sub
+
     <Fact>
     Public Sub HistoryCountTellsWhichFollowUpTheLineForbids()
         Dim k As Kind = Kind.All("UC"), patient As String = Kind.NewPatient(), bll As New LinesAndTubesCareBLL
