@@ -172,7 +172,9 @@ Partial Class NS_LinesAndTubesCare
             Return retVal
 
         Catch ex As Exception
-
+            _genFun.AddToLogFile("Method Name : " + System.Reflection.MethodBase.GetCurrentMethod().Name + " , Exception Name: " + ex.Message + " Exception Source : " + ex.Source, ex, "", "")
+            retVal.Add("STATUS", ex.Message)
+            Return retVal
         End Try
     End Function
 #End Region

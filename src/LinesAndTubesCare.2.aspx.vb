@@ -160,6 +160,9 @@ Partial Class NS_LinesAndTubesCare
             Return _dictResult
         Catch ex As Exception
             _error = ex
+            _genFunction.AddToLogFile("Method Name : " & System.Reflection.MethodBase.GetCurrentMethod().Name & " , Exception Name: " & _error.Message & " Exception Source : " & _error.Source, _error, "", "")
+            _dictResult.Add("STATUS", _error.Message)
+            Return _dictResult
         End Try
     End Function
 
@@ -319,6 +322,9 @@ Partial Class NS_LinesAndTubesCare
             Return _dictResult
         Catch ex As Exception
             _error = ex
+            _genFunction.AddToLogFile("Method Name : " & System.Reflection.MethodBase.GetCurrentMethod().Name & " , Exception Name: " & _error.Message & " Exception Source : " & _error.Source, _error, "", "")
+            _dictResult.Add("STATUS", _error.Message)
+            Return _dictResult
         End Try
     End Function
 

@@ -183,6 +183,9 @@ Partial Public Class NS_LinesAndTubesCare
             End If
             Return DocResult
         Catch ex As Exception
+            GenFun.AddToLogFile("Method Name : " & System.Reflection.MethodBase.GetCurrentMethod().Name & " , Exception Name: " & ex.Message & " Exception Source : " & ex.Source, ex, "", "")
+            DocResult.Add("STATUS", ex.Message)
+            Return DocResult
         End Try
 
     End Function

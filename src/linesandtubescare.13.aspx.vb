@@ -146,7 +146,9 @@ Partial Public Class NS_LinesAndTubesCare
             End If
             Return dtResult
         Catch ex As Exception
-
+            gFun.AddToLogFile("Method Name : " + System.Reflection.MethodBase.GetCurrentMethod().Name + " , Exception Name: " + ex.Message + " Exception Source : " + ex.Source, ex, "", "")
+            dtResult.Add("STATUS", ex.Message)
+            Return dtResult
         End Try
 
     End Function

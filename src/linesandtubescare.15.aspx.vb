@@ -174,12 +174,13 @@ Partial Class NS_LinesAndTubesCare
             Return dic
 
         Catch ex As Exception
-
+            _genFun.AddToLogFile("Method Name : " & System.Reflection.MethodBase.GetCurrentMethod().Name & " , Exception Name: " & ex.Message & " Exception Source : " & ex.Source, ex, "", "")
+            dic.Add("STATUS", ex.Message)
         Finally
 
         End Try
 
-        Return Nothing
+        Return dic
     End Function
 
 #End Region

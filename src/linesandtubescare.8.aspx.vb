@@ -149,7 +149,9 @@ Partial Public Class NS_LinesAndTubesCare
             End If
             Return arrDictParams
         Catch ex As Exception
-
+            objGen.AddToLogFile("Method Name : " & System.Reflection.MethodBase.GetCurrentMethod().Name & " , Exception Name: " & ex.Message & " Exception Source : " & ex.Source, ex, "", "")
+            arrDictParams.Add("STATUS", ex.Message)
+            Return arrDictParams
         End Try
 
     End Function

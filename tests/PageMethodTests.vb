@@ -61,6 +61,16 @@ Public Class PageMethodTests
         Assert.Equal(2, k.History(patient).Rows.Count)
     End Sub
 
+    <Theory, MemberData(NameOf(Kind.Nodes), MemberType:=GetType(Kind))>
+    Public Sub SaveThatFailsAnswersWithItsErrorAndLogsIt(ByVal Node As String)
+        Dim k As Kind = Kind.All(Node)
+        Dim p = k.Params(Kind.NewPatient(), k.First, Kind.Stamp(DateTime.Now.AddHours(-1)))
+        p.Remove(k.OthersKey)
+        Dim status As String = k.Save(p)("STATUS")
+        Dim log As String = IO.File.ReadAllText(IO.Path.Combine(AppDomain.CurrentDomain.BaseDirectory, "App_Data", "ErrorLog.txt"))
+        Assert.Contains("Method Name : " & k.Save.Method.Name & " , Exception Name: " & status & " ", log)
+    End Sub
+
     <Fact>
     Public Sub HistoryCountTellsWhichFollowUpTheLineForbids()
         Dim k As Kind = Kind.All("UC"), patient As String = Kind.NewPatient(), bll As New LinesAndTubesCareBLL
