@@ -20,8 +20,6 @@ Partial Class NS_LinesAndTubesCare
     Public Sub Create_ArterialLine()
         Dim sb As New StringBuilder()
         Dim dtGetActivity As New DataTable
-        Dim dtGetView As New DataTable
-        Dim htmltable As String = ""
         Dim objTubes As Cylaza.Sysatro.CAS.Domain.LinesAndTubesCareBLL = New Cylaza.Sysatro.CAS.Domain.LinesAndTubesCareBLL()
         Try
             sb.Append("")

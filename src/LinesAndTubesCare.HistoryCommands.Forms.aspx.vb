@@ -12,7 +12,6 @@ Partial Class NS_LinesAndTubesCare
     ''' exception is logged and swallowed, so the user sees no error.
     ''' </summary>
     Protected Sub rptr_History_ItemCommand(ByVal source As Object, ByVal e As System.Web.UI.WebControls.RepeaterCommandEventArgs) Handles rptr_History.ItemCommand
-        Dim strSerialNo As String = ""
         Dim objBLL As New Cylaza.Sysatro.CAS.Domain.LinesAndTubesCareBLL()
         Try
             Select Case e.CommandName

@@ -20,7 +20,6 @@ Partial Public Class NS_LinesAndTubesCare
         Dim strHtml As New System.Text.StringBuilder
         Dim dtActivityList As New DataTable
         Dim dtSavedValues As New DataTable
-        Dim strSerailno As String = ""
         Dim BLL As New LinesAndTubesCareBLL
 
         Try

@@ -24,7 +24,6 @@ Partial Class NS_LinesAndTubesCare
         Dim StringbIns As New System.Text.StringBuilder
         Dim dtModel As DataTable = New DataTable
         Dim dtIns As DataTable = New DataTable
-        Dim strperf As String = ""
         Dim LTCbllObj As New LinesAndTubesCareBLL
         Try
             StringbIns.Append("")

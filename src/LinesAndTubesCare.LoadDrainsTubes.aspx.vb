@@ -15,7 +15,6 @@ Partial Class NS_LinesAndTubesCare
         Dim str As New System.Text.StringBuilder
         Dim dtTempActivity As New DataTable
         Dim dtTempDrainTubes As New DataTable
-        Dim strDrainTubeType As String = ""
         Dim objTube As New Cylaza.Sysatro.CAS.Domain.LinesAndTubesCareBLL
         Try
             str.Append("")

@@ -19,7 +19,6 @@ Partial Class NS_LinesAndTubesCare
         Dim sb As New System.Text.StringBuilder()
         Dim ds As New DataTable
         Dim dt As New DataTable
-        Dim str As String = ""
         Try
 
             Dim objExam As New LinesAndTubesCareBLL

@@ -12,7 +12,7 @@ Partial Class NS_LinesAndTubesCare
 #End Region
 
     Public Sub LoadNasoOrogastricTube(ByVal SerialNo As String)
-        Dim StrBuild As New StringBuilder, dt As New DataTable, dt1 As New DataTable, strfirstnumber As String = ""
+        Dim StrBuild As New StringBuilder, dt As New DataTable, dt1 As New DataTable
         Dim _objLinesAndTubesCare As New LinesAndTubesCareBLL
         Try
             StrBuild.Append("")

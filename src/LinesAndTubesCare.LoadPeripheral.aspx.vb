@@ -23,7 +23,6 @@ Partial Public Class NS_LinesAndTubesCare
         Dim dtHead As New DataTable
         Dim dtView As New DataTable
         Dim dRow As DataRow
-        Dim strHead As String = ""
 
         Dim _exe As New LinesAndTubesCareBLL
         Try

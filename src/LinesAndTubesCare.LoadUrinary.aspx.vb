@@ -23,7 +23,6 @@ Partial Class NS_LinesAndTubesCare
         Dim sb As New StringBuilder
         Dim dtGIrdData As New DataTable
         Dim dtData As New DataTable
-        Dim strJson As String = ""
         Dim vBll As New LinesAndTubesCareBLL
         Try
             sb.Append("")

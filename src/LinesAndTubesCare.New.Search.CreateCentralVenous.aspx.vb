@@ -91,9 +91,7 @@ Partial Public Class NS_LinesAndTubesCare
     Sub Create_CentralVenousLine()
         Dim sbHead As New StringBuilder
         Dim dtHead As New DataTable
-        Dim dtFull As New DataTable
         Dim drRow As DataRow
-        Dim tmpStr As String = ""
         Dim objLinesAndTubesCareBLL As New LinesAndTubesCareBLL
         Try
             sbHead.Append("")

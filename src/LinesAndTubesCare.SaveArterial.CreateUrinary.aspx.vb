@@ -159,8 +159,6 @@ Partial Public Class NS_LinesAndTubesCare
     Public Sub Create_UrinaryCathetral()
         Dim sb As New StringBuilder
         Dim dt As New DataTable
-        Dim dt1 As New DataTable
-        Dim id As String = ""
         Dim ltc As New LinesAndTubesCareBLL()
         Try
             sb.Append("")

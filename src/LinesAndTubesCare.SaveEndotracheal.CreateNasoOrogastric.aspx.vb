@@ -183,8 +183,7 @@ Partial Class NS_LinesAndTubesCare
     Public Sub Create_NasoOrogastricTube()
 
         Dim strActivityHead As New StringBuilder
-        Dim dtLeftHead, dtTubeVal As New DataTable
-        Dim strActDate As String = ""
+        Dim dtLeftHead As New DataTable
 
         Dim _LinesAndTubesCareBLL As New LinesAndTubesCareBLL
         Try

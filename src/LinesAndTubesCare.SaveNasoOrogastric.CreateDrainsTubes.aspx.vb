@@ -159,8 +159,6 @@ Partial Public Class NS_LinesAndTubesCare
     Public Sub Create_DrainsTubes()
         Dim sb As New System.Text.StringBuilder()
         Dim dtHeadlines As New DataTable
-        Dim dtReqDetails As New DataTable
-        Dim qryStr As String = ""
         Dim oLnT As New Cylaza.Sysatro.CAS.Domain.LinesAndTubesCareBLL
         Try
             sb.Append("")

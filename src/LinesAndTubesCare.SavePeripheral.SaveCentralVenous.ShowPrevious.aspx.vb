@@ -331,11 +331,7 @@ Partial Class NS_LinesAndTubesCare
 
     Protected Sub btnLoad_ServerClick(sender As Object, e As EventArgs) Handles btnLoad.ServerClick
 
-        Dim _FormSlno As String = ""
-        Dim _linesAndTubesBLL As New Domain.LinesAndTubesCareBLL
-
         Dim _error As Exception
-        Dim _dtLCNForm As New DataTable
         Try
 
 

@@ -32,7 +32,6 @@ Partial Public Class NS_LinesAndTubesCare
         Dim FormSlno As String = ""
         Dim LcnSlno As String = ""
         Dim strFormName As String = ""
-        Dim dtYearClose As New DataTable
         Try
             With InputUrinary
                 If paramData("_ActivityDate").ToString.Trim = "" Then
@@ -195,8 +194,6 @@ Partial Public Class NS_LinesAndTubesCare
     Public Sub Create_EndotrachealTubeCare()
         Dim strDiv As New StringBuilder
         Dim DtSubHead As New DataTable
-        Dim DtChildList As New DataTable
-        Dim hidSubHead As String = ""
         Dim _tlcBLL As New LinesAndTubesCareBLL
         Try
             strDiv.Append("")

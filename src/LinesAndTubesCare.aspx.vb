@@ -46,8 +46,6 @@ Partial Public Class NS_LinesAndTubesCare
         ''************************************* Creates Left Headlines *************************************
         Dim FormBuild As New StringBuilder()
         Dim l_Dt_tab As New DataTable
-        Dim l_DT2_Tab As New DataTable
-        Dim _table As String = ""
         Dim _LnTbl As New LinesAndTubesCareBLL
 
         Try
