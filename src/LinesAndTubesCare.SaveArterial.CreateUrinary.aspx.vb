@@ -35,8 +35,7 @@ Partial Public Class NS_LinesAndTubesCare
                     Else
                         .ActivityDate = dtm
                         .DateRqd = "Y"
-                        Dim serTime As DateTime = DateTime.Now
-                        If dtm > serTime Then
+                        If dtm > DateTime.Now Then
                             arrDictParams.Add("STATUS", "Compare")
                             Return arrDictParams
                         ElseIf paramData("_Activity") <> "A" Then

@@ -20,7 +20,6 @@ Partial Class NS_LinesAndTubesCare
         Dim strFormName As String = ""
         Dim ActivityDate As New DateTime
         Dim dtActivity As New DataTable
-        Dim newAdDate As New DateTime
         Dim bllPatient As InPatientBLL
         Dim dtPatientDetl As DataTable
         Dim _drDate As DataRow
@@ -37,8 +36,7 @@ Partial Class NS_LinesAndTubesCare
                     .ActivityDate = ActivityDate
                     .DateRqd = "Y"
 
-                    newAdDate = DateTime.Now
-                    If ActivityDate > newAdDate Then
+                    If ActivityDate > DateTime.Now Then
 
                         dic.Add("STATUS", "Compare")
                         Return dic
@@ -153,7 +151,6 @@ Partial Class NS_LinesAndTubesCare
                 strFormSlno = paramData("FormSlno")
                 strLcnSlno = paramData("LcnSlno")
                 bllPatient = New InPatientBLL
-                dtPatientDetl = New DataTable
                 dtPatientDetl = bllPatient.GetPatientBedCode((paramData("IpNo")))
                 If dtPatientDetl.Rows.Count > 0 Then
                     .BedCode = dtPatientDetl.Rows(0)("BD_CODE").ToString()

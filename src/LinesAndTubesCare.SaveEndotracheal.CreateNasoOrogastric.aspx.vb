@@ -34,8 +34,7 @@ Partial Class NS_LinesAndTubesCare
                         .ActivityDate = _activityDate
                         .DateRqd = "Y"
 
-                        Dim todayDate As DateTime = Date.Now
-                        If _activityDate > todayDate Then
+                        If _activityDate > Date.Now Then
                             retVal.Add("STATUS", "Compare")
                             Return retVal
                         End If

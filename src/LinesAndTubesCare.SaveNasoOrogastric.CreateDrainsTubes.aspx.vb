@@ -39,8 +39,7 @@ Partial Public Class NS_LinesAndTubesCare
                     .ActivityDate = conDate
                     .DateRqd = "Y"
                     'if date is greather than current datetime, show msg as invalid datetime 
-                    Dim d As DateTime = DateTime.Now
-                    If Date.Compare(conDate, d) > 0 Then
+                    If Date.Compare(conDate, DateTime.Now) > 0 Then
                         dtResult.Add("STATUS", "Compare")
                         Return dtResult
                     End If

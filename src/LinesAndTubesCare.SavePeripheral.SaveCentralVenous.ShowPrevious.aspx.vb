@@ -30,9 +30,7 @@ Partial Class NS_LinesAndTubesCare
         Dim _result As String
         Dim _dtBed As DataTable
         Dim _inPatientBLL As Domain.InPatientBLL
-        Dim _currentDate As DateTime
         Dim dr As DataRow
-        Dim _error As Exception
         Try
             With _linesAndTubesDto
                 If paramData("_ActivityDate").ToString().Trim() <> "" Then
@@ -42,8 +40,7 @@ Partial Class NS_LinesAndTubesCare
                     End If
                     .ActivityDate = _activityDate
                     .DateRqd = "Y"
-                    _currentDate = DateTime.Now
-                    If DateTime.Compare(_activityDate, _currentDate) > 0 Then
+                    If DateTime.Compare(_activityDate, DateTime.Now) > 0 Then
                         _dictResult.Add("STATUS", "Compare")
                         Return _dictResult
                     End If
@@ -141,7 +138,6 @@ Partial Class NS_LinesAndTubesCare
                 _LcnSlno = paramData("LcnSlno")
 
                 _inPatientBLL = New Domain.InPatientBLL
-                _dtBed = New DataTable
                 _dtBed = _inPatientBLL.GetPatientBedCode(paramData("IpNo"))
                 If _dtBed.Rows.Count > 0 Then
                     .BedCode = CStr(_dtBed.Rows(0)("BD_CODE"))
@@ -159,9 +155,8 @@ Partial Class NS_LinesAndTubesCare
             End If
             Return _dictResult
         Catch ex As Exception
-            _error = ex
-            _genFunction.AddToLogFile("Method Name : " & System.Reflection.MethodBase.GetCurrentMethod().Name & " , Exception Name: " & _error.Message & " Exception Source : " & _error.Source, _error, "", "")
-            _dictResult.Add("STATUS", _error.Message)
+            _genFunction.AddToLogFile("Method Name : " & System.Reflection.MethodBase.GetCurrentMethod().Name & " , Exception Name: " & ex.Message & " Exception Source : " & ex.Source, ex, "", "")
+            _dictResult.Add("STATUS", ex.Message)
             Return _dictResult
         End Try
     End Function
@@ -182,9 +177,7 @@ Partial Class NS_LinesAndTubesCare
         Dim _result As String
         Dim _dtBed As DataTable
         Dim _inPatientBLL As Domain.InPatientBLL
-        Dim _currentDate As DateTime
         Dim dr As DataRow
-        Dim _error As Exception
         Try
             With _centralVenousDto
                 If paramData("_ActivityDate").ToString().Trim() <> "" Then
@@ -194,8 +187,7 @@ Partial Class NS_LinesAndTubesCare
                     End If
                     .ActivityDate = _activityDate
                     .DateRqd = "Y"
-                    _currentDate = DateTime.Now
-                    If DateTime.Compare(_activityDate, _currentDate) > 0 Then
+                    If DateTime.Compare(_activityDate, DateTime.Now) > 0 Then
                         _dictResult.Add("STATUS", "Compare")
                         Return _dictResult
                     End If
@@ -303,7 +295,6 @@ Partial Class NS_LinesAndTubesCare
                 _LcnSlno = paramData("LcnSlno")
 
                 _inPatientBLL = New Domain.InPatientBLL
-                _dtBed = New DataTable
                 _dtBed = _inPatientBLL.GetPatientBedCode(paramData("IpNo"))
                 If _dtBed.Rows.Count > 0 Then
                     .BedCode = CStr(_dtBed.Rows(0)("BD_CODE"))
@@ -321,9 +312,8 @@ Partial Class NS_LinesAndTubesCare
             End If
             Return _dictResult
         Catch ex As Exception
-            _error = ex
-            _genFunction.AddToLogFile("Method Name : " & System.Reflection.MethodBase.GetCurrentMethod().Name & " , Exception Name: " & _error.Message & " Exception Source : " & _error.Source, _error, "", "")
-            _dictResult.Add("STATUS", _error.Message)
+            _genFunction.AddToLogFile("Method Name : " & System.Reflection.MethodBase.GetCurrentMethod().Name & " , Exception Name: " & ex.Message & " Exception Source : " & ex.Source, ex, "", "")
+            _dictResult.Add("STATUS", ex.Message)
             Return _dictResult
         End Try
     End Function
@@ -331,7 +321,6 @@ Partial Class NS_LinesAndTubesCare
 
     Protected Sub btnLoad_ServerClick(sender As Object, e As EventArgs) Handles btnLoad.ServerClick
 
-        Dim _error As Exception
         Try
 
 
@@ -358,8 +347,7 @@ Partial Class NS_LinesAndTubesCare
             DisplayNodeSelection()
 
         Catch ex As Exception
-            _error = ex
-            _genFun.AddToLogFile(("Method Name : " & System.Reflection.MethodBase.GetCurrentMethod().Name) & " , Exception Name: " & _error.Message & " Exception Path : " + Request.RawUrl + " Exception Source : " + _error.Source, _error, "", "")
+            _genFun.AddToLogFile(("Method Name : " & System.Reflection.MethodBase.GetCurrentMethod().Name) & " , Exception Name: " & ex.Message & " Exception Path : " + Request.RawUrl + " Exception Source : " + ex.Source, ex, "", "")
 
         End Try
     End Sub

@@ -45,9 +45,8 @@ Partial Public Class NS_LinesAndTubesCare
 
                         .DateRqd = "Y"
 
-                        'Validate admission date
-                        Dim serverDt As DateTime = DateTime.Now
-                        If dtmDate > serverDt Then
+                        'The activity date may not be later than now
+                        If dtmDate > DateTime.Now Then
                             DocResult.Add("STATUS", "Compare")
                             Return DocResult
                         End If
