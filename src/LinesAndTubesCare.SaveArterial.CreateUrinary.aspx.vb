@@ -28,8 +28,8 @@ Partial Public Class NS_LinesAndTubesCare
 
         Try
             With objLineDto
-                If paramData("_ActivityDate").ToString().Trim() <> "" Then
-                    If Not (objGen.ConvertToDate(paramData("_ActivityDate").ToString().Trim(), dtm, "dd/MM/yyyy hh:mm:ss tt")) Then
+                If paramData("_ActivityDate").Trim() <> "" Then
+                    If Not (objGen.ConvertToDate(paramData("_ActivityDate").Trim(), dtm, "dd/MM/yyyy hh:mm:ss tt")) Then
                         arrDictParams.Add("STATUS", "Format")
                         Return arrDictParams
                     Else

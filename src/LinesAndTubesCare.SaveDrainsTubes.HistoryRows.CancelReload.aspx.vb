@@ -26,9 +26,9 @@ Partial Class NS_LinesAndTubesCare
         Try
 
             With dtls
-                If paramData("_ActivityDate").ToString.Trim <> "" Then
+                If paramData("_ActivityDate").Trim <> "" Then
 
-                    If _genFun.ConvertToDate(paramData("_ActivityDate").ToString.Trim, ActivityDate, "dd/MM/yyyy hh:mm:ss tt") = False Then
+                    If _genFun.ConvertToDate(paramData("_ActivityDate").Trim, ActivityDate, "dd/MM/yyyy hh:mm:ss tt") = False Then
 
                         dic.Add("STATUS", "Format")
                         Return dic

@@ -24,9 +24,9 @@ Partial Class NS_LinesAndTubesCare
             With _linesAndTubesCare
 
                 .Activity = paramData.Item("_Activity")
-                If paramData.Item("_ActivityDate").ToString().Trim <> "" Then
+                If paramData.Item("_ActivityDate").Trim <> "" Then
                     Dim _activityDate As DateTime
-                    If _genFun.ConvertToDate(paramData.Item("_ActivityDate").ToString().Trim, _activityDate, "dd/MM/yyyy hh:mm:ss tt") = False Then
+                    If _genFun.ConvertToDate(paramData.Item("_ActivityDate").Trim, _activityDate, "dd/MM/yyyy hh:mm:ss tt") = False Then
                         retVal.Add("STATUS", "Format")
                         Return retVal
                     Else

@@ -31,8 +31,8 @@ Partial Public Class NS_LinesAndTubesCare
         Try
             Dim conDate As New DateTime
             With NasoOrogastricTubeDet
-                If paramData("_ActivityDate").ToString().Trim() <> "" Then
-                    If Not gFun.ConvertToDate(paramData("_ActivityDate").ToString().Trim(), conDate, "dd/MM/yyyy hh:mm:ss tt") Then
+                If paramData("_ActivityDate").Trim() <> "" Then
+                    If Not gFun.ConvertToDate(paramData("_ActivityDate").Trim(), conDate, "dd/MM/yyyy hh:mm:ss tt") Then
                         dtResult.Add("STATUS", "Format")
                         Return dtResult
                     End If

@@ -33,8 +33,8 @@ Partial Class NS_LinesAndTubesCare
         Dim dr As DataRow
         Try
             With _linesAndTubesDto
-                If paramData("_ActivityDate").ToString().Trim() <> "" Then
-                    If Not _genFunction.ConvertToDate(paramData("_ActivityDate").ToString().Trim(), _activityDate, "dd/MM/yyyy hh:mm:ss tt") Then
+                If paramData("_ActivityDate").Trim() <> "" Then
+                    If Not _genFunction.ConvertToDate(paramData("_ActivityDate").Trim(), _activityDate, "dd/MM/yyyy hh:mm:ss tt") Then
                         _dictResult.Add("STATUS", "Format")
                         Return _dictResult
                     End If
@@ -180,8 +180,8 @@ Partial Class NS_LinesAndTubesCare
         Dim dr As DataRow
         Try
             With _centralVenousDto
-                If paramData("_ActivityDate").ToString().Trim() <> "" Then
-                    If Not _genFunction.ConvertToDate(paramData("_ActivityDate").ToString().Trim(), _activityDate, "dd/MM/yyyy hh:mm:ss tt") Then
+                If paramData("_ActivityDate").Trim() <> "" Then
+                    If Not _genFunction.ConvertToDate(paramData("_ActivityDate").Trim(), _activityDate, "dd/MM/yyyy hh:mm:ss tt") Then
                         _dictResult.Add("STATUS", "Format")
                         Return _dictResult
                     End If

@@ -34,10 +34,10 @@ Partial Public Class NS_LinesAndTubesCare
         Dim strFormName As String = ""
         Try
             With InputUrinary
-                If paramData("_ActivityDate").ToString.Trim = "" Then
+                If paramData("_ActivityDate").Trim = "" Then
                     .DateRqd = "N"
                 Else
-                    If (GenFun.ConvertToDate(paramData("_ActivityDate").ToString.Trim, dtmDate, "dd/MM/yyyy hh:mm:ss tt") = False) Then
+                    If (GenFun.ConvertToDate(paramData("_ActivityDate").Trim, dtmDate, "dd/MM/yyyy hh:mm:ss tt") = False) Then
                         DocResult.Add("STATUS", "Format")
                         Return DocResult
                     Else
