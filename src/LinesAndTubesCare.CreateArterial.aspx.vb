@@ -19,7 +19,7 @@ Partial Class NS_LinesAndTubesCare
     ''' </summary>
     Public Sub Create_ArterialLine()
         Dim sb As New StringBuilder()
-        Dim dtGetActivity As New DataTable
+        Dim dtHeadlines As New DataTable
         Dim objTubes As Cylaza.Sysatro.CAS.Domain.LinesAndTubesCareBLL = New Cylaza.Sysatro.CAS.Domain.LinesAndTubesCareBLL()
         Try
             sb.Append("")
@@ -29,12 +29,12 @@ Partial Class NS_LinesAndTubesCare
             ' Headings are keyed by the hidden selected text and the activity's display text. If
             ' the dropdown has no selected item, reading its text throws; the catch below logs it
             ' and the div stays empty.
-            dtGetActivity = objTubes.GetLeftHeadlines(hidSelectedText.Value, ddlActivity.SelectedItem.Text)
-            If dtGetActivity.Rows.Count > 0 Then
+            dtHeadlines = objTubes.GetLeftHeadlines(hidSelectedText.Value, ddlActivity.SelectedItem.Text)
+            If dtHeadlines.Rows.Count > 0 Then
                 sb.AppendLine("<table border=1 style='table-layout:fixed; overflow:scroll; border-collapse:collapse; width:100%;'>")
                 ' Rows appear in the order the table returns them. Control ids are fixed, so a
                 ' heading that comes back twice renders duplicate ids.
-                For Each dr As DataRow In dtGetActivity.Rows
+                For Each dr As DataRow In dtHeadlines.Rows
                     sb.AppendLine("<tr><td style='width:20%;padding:5px; vertical-align:middle;'>" + dr("LTC_SUBDESC").ToString() + "</td>")
                     sb.AppendLine("<td style='padding:5px;'>")
                     ' Headings are matched against these exact strings, so a heading spelled

@@ -40,12 +40,12 @@ Partial Class NS_LinesAndTubesCare
                     ' entry.
                     Me.hidFormSlno.Value = ""
                     DisplayNodeSelection()
-                    Dim PrefixCount As Integer = 0
+                    Dim HistoryCount As Integer = 0
                     ' The history check is skipped when the row has no LCN serial. The form then
                     ' opens without it.
                     If Me.ddlActivity.SelectedValue = "R" And Me.hidLcnSlno.Value <> "" Then
-                        PrefixCount = objBLL.GetHistoryCount(Me.hidSelectedNode.Value, Request("Pt_No"), Request("IpNo"), Request("DoCode"), "Y", Me.hidLcnSlno.Value, Me.ddlActivity.SelectedValue)
-                        If (PrefixCount > 0) Then
+                        HistoryCount = objBLL.GetHistoryCount(Me.hidSelectedNode.Value, Request("Pt_No"), Request("IpNo"), Request("DoCode"), "Y", Me.hidLcnSlno.Value, Me.ddlActivity.SelectedValue)
+                        If (HistoryCount > 0) Then
                             ' Exit Sub leaves the previous view and the buttons as they were. The
                             ' steps after End Select do not run.
                             _genFun.RunScript(Me, "ShowError('Warning','Already Removed');", True)
@@ -64,10 +64,10 @@ Partial Class NS_LinesAndTubesCare
                     Me.hidLcnSlno.Value = CType(e.Item.FindControl("tdLcnSlno"), HtmlTableCell).InnerText.Trim()
                     Me.hidFormSlno.Value = ""
                     DisplayNodeSelection()
-                    Dim PrefixCount As Integer = 0
+                    Dim HistoryCount As Integer = 0
                     If Me.ddlActivity.SelectedValue = "D" And Me.hidLcnSlno.Value <> "" Then
-                        PrefixCount = objBLL.GetHistoryCount(Me.hidSelectedNode.Value, Request("Pt_No"), Request("IpNo"), Request("DoCode"), "Y", Me.hidLcnSlno.Value, Me.ddlActivity.SelectedValue)
-                        If (PrefixCount > 0) Then
+                        HistoryCount = objBLL.GetHistoryCount(Me.hidSelectedNode.Value, Request("Pt_No"), Request("IpNo"), Request("DoCode"), "Y", Me.hidLcnSlno.Value, Me.ddlActivity.SelectedValue)
+                        If (HistoryCount > 0) Then
                             _genFun.RunScript(Me, "ShowError('Warning','Already Discontinued');", True)
                             Exit Sub
                         End If
@@ -84,10 +84,10 @@ Partial Class NS_LinesAndTubesCare
                     Me.hidLcnSlno.Value = CType(e.Item.FindControl("tdLcnSlno"), HtmlTableCell).InnerText.Trim()
                     Me.hidFormSlno.Value = ""
                     DisplayNodeSelection()
-                    Dim PrefixCount As Integer = 0
+                    Dim HistoryCount As Integer = 0
                     If Me.ddlActivity.SelectedValue = "M" And Me.hidLcnSlno.Value <> "" Then
-                        PrefixCount = objBLL.GetHistoryCount(Me.hidSelectedNode.Value, Request("Pt_No"), Request("IpNo"), Request("DoCode"), "Y", Me.hidLcnSlno.Value, Me.ddlActivity.SelectedValue)
-                        If (PrefixCount > 0) Then
+                        HistoryCount = objBLL.GetHistoryCount(Me.hidSelectedNode.Value, Request("Pt_No"), Request("IpNo"), Request("DoCode"), "Y", Me.hidLcnSlno.Value, Me.ddlActivity.SelectedValue)
+                        If (HistoryCount > 0) Then
                             ' A count above zero blocks monitoring. The message says the entry is
                             ' already discontinued or removed.
                             _genFun.RunScript(Me, "ShowError('Warning','Monitoring not possible. Already Discontinued/ Removed');", True)

@@ -22,7 +22,7 @@ Partial Class NS_LinesAndTubesCare
     ''' </summary>
     Public Sub LoadCentralVenousLines(ByVal SerialNo As String)
         Dim StringbIns As New System.Text.StringBuilder
-        Dim dtModel As DataTable = New DataTable
+        Dim dtHeadlines As DataTable = New DataTable
         Dim dtIns As DataTable = New DataTable
         Dim LTCbllObj As New LinesAndTubesCareBLL
         Try
@@ -44,9 +44,9 @@ Partial Class NS_LinesAndTubesCare
                 ' Each row returned here becomes one table row, in the order returned. Its
                 ' LTC_SUBDESC text picks which inputs are drawn. A heading that matches none of
                 ' the branches below still gets a row, with an empty cell.
-                dtModel = LTCbllObj.GetLeftHeadlines(hidSelectedText.Value, ddlActivity.SelectedItem.Text)
+                dtHeadlines = LTCbllObj.GetLeftHeadlines(hidSelectedText.Value, ddlActivity.SelectedItem.Text)
                 StringbIns.AppendLine("<table border=1 style='table-layout:fixed; overflow:scroll; border-collapse:collapse; width:100%;'>")
-                For Each row As DataRow In dtModel.Rows
+                For Each row As DataRow In dtHeadlines.Rows
                     ' The heading text is written as it comes from the data. The branches below
                     ' compare it as an exact string, so changing a heading's wording in the data
                     ' removes its inputs from the form.

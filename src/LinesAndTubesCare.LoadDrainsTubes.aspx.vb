@@ -13,7 +13,7 @@ Partial Class NS_LinesAndTubesCare
     ''' </summary>
     Sub LoadDrainsTubes(ByVal SerialNo As String)
         Dim str As New System.Text.StringBuilder
-        Dim dtTempActivity As New DataTable
+        Dim dtHeadlines As New DataTable
         Dim dtTempDrainTubes As New DataTable
         Dim objTube As New Cylaza.Sysatro.CAS.Domain.LinesAndTubesCareBLL
         Try
@@ -34,20 +34,20 @@ Partial Class NS_LinesAndTubesCare
                 ' The rows returned here set which fields appear and in what order. Each row gets
                 ' a table row even when its heading matches none of the branches below; that row
                 ' then has an empty value cell.
-                dtTempActivity = objTube.GetLeftHeadlines(hidSelectedText.Value, ddlActivity.SelectedItem.Text)
+                dtHeadlines = objTube.GetLeftHeadlines(hidSelectedText.Value, ddlActivity.SelectedItem.Text)
                 str.AppendLine("<table border=1 style='table-layout:fixed; overflow:scroll; border-collapse:collapse; width:100%;'>")
-                For Each dtrTemHead As DataRow In dtTempActivity.Rows
-                    str.AppendLine("<tr><td style='width:20%;padding:5px; vertical-align:middle;'>" & dtrTemHead("LTC_SUBDESC").ToString & "</td>")
+                For Each drHead As DataRow In dtHeadlines.Rows
+                    str.AppendLine("<tr><td style='width:20%;padding:5px; vertical-align:middle;'>" & drHead("LTC_SUBDESC").ToString & "</td>")
                     str.AppendLine("<td style='padding:5px;'>")
                     ' Headings are matched on their exact, case-sensitive text. Renaming a heading
                     ' where it is stored drops its field from this form.
-                    If dtrTemHead("LTC_SUBDESC").ToString = "Activity date and time" Then
+                    If drHead("LTC_SUBDESC").ToString = "Activity date and time" Then
                         str.AppendLine("<input type='textbox' id='txt_InsertDt' placeholder='dd/mm/yyyy hh:mm am/pm' ")
                         ' IIf evaluates both branches, so HtmlEncode runs even when the stored
                         ' value is empty.
                         str.AppendLine("value='" & IIf(dtTempDrainTubes.Rows(0).Item("LDD_ACTIVITYDATE").ToString <> "", Server.HtmlEncode(dtTempDrainTubes.Rows(0).Item("LDD_ACTIVITYDATE").ToString), "") & "' ")
                         str.AppendLine("readonly>")
-                    ElseIf dtrTemHead("LTC_SUBDESC").ToString = "Type of Tube/Drain" Then
+                    ElseIf drHead("LTC_SUBDESC").ToString = "Type of Tube/Drain" Then
                         str.AppendLine("<label style='display: inline-block; margin-bottom:3px;'>")
                         ' No option is marked selected here. The stored tube type reaches the page
                         ' only through the data-showType attribute.
@@ -60,7 +60,7 @@ Partial Class NS_LinesAndTubesCare
                         str.AppendLine("<option value='SuprapubicCatheter'>Suprapubic catheter</option><option value='Others'>Others</option>")
                         str.AppendLine("<option value='LumbarDrain'>Lumbar drain</option></select></label>")
 
-                    ElseIf dtrTemHead("LTC_SUBDESC").ToString = "Activity done by" Then
+                    ElseIf drHead("LTC_SUBDESC").ToString = "Activity done by" Then
                         str.AppendLine("<label style='display: inline-block; margin-bottom:3px;'>")
                         ' Both radios share the name rad_User, so the browser keeps at most one of
                         ' them checked. Which one is checked follows LDC_PERFORMEDBY being "D" or
@@ -91,7 +91,7 @@ Partial Class NS_LinesAndTubesCare
                             str.AppendLine("value='" & IIf(dtTempDrainTubes.Rows(0).Item("LDC_PERFORMUSCODE").ToString <> "", Server.HtmlEncode(dtTempDrainTubes.Rows(0).Item("LDC_PERFORMUSCODE").ToString), "") & "'")
                             str.AppendLine(" runat='server'/>")
                         End If
-                    ElseIf dtrTemHead("LTC_SUBDESC").ToString = "Tube/Drain Assessment" Then
+                    ElseIf drHead("LTC_SUBDESC").ToString = "Tube/Drain Assessment" Then
                         str.AppendLine("<label style='display: inline-block; margin-bottom:3px; width:30%;'>")
                         str.AppendLine("<input type='checkbox' id='chk_IntactPatent' style='margin-right:5px; '")
                         ' A box is checked only when its column is exactly "Y". Any other value
@@ -128,7 +128,7 @@ Partial Class NS_LinesAndTubesCare
                         str.AppendLine("<label style='display: inline-block; margin-bottom:3px; width:30%;'>")
                         str.AppendLine("<input type='checkbox' id='chk_AccidentRemoval' style='margin-right:5px; '")
                         str.AppendLine("" & IIf(dtTempDrainTubes.Rows(0).Item("LDC_DRAINTUBEASSESSACCIREMVL").ToString = "Y", "checked", "") & ">Accidental Removal</label>")
-                    ElseIf dtrTemHead("LTC_SUBDESC").ToString = "Colour of the Drain" Then
+                    ElseIf drHead("LTC_SUBDESC").ToString = "Colour of the Drain" Then
                         str.AppendLine("<label style='display: inline-block; margin-bottom:3px;width: 30%;'>")
                         str.AppendLine("<input type='checkbox' id='chk_Bloody' style='margin-right:5px; '")
                         str.AppendLine("" & IIf(dtTempDrainTubes.Rows(0).Item("LDC_DRAINCOLORBLOODY").ToString = "Y", "checked", "") & ">Bloody</label>")
@@ -136,7 +136,7 @@ Partial Class NS_LinesAndTubesCare
                         str.AppendLine("<input type='checkbox' id='chk_BloodTinged' style='margin-right:5px; '")
                         str.AppendLine("" & IIf(dtTempDrainTubes.Rows(0).Item("LDC_DRAINCOLORBLOODTINGED").ToString = "Y", "checked", "") & ">Blood Tinged</label>")
 
-                    ElseIf dtrTemHead("LTC_SUBDESC").ToString = "Gauge" Then
+                    ElseIf drHead("LTC_SUBDESC").ToString = "Gauge" Then
                         str.AppendLine("<label style='display: inline-block; margin-bottom:3px;width: 30%;'>")
                         ' The value attributes repeat across these boxes, so only the ids tell
                         ' them apart. The checked state comes from the LDC_GAUGE* columns.
@@ -157,7 +157,7 @@ Partial Class NS_LinesAndTubesCare
                         str.AppendLine("<label style='display: inline-block; margin-bottom:3px;width: 30%;'>")
                         str.AppendLine("<input type='checkbox' value='Triple' id='chk_Yellow' style='margin-right:5px; '")
                         str.AppendLine("" & IIf(dtTempDrainTubes.Rows(0).Item("LDC_GAUGEYELLOW").ToString = "Y", "checked", "") & ">Yellow</label>")
-                    ElseIf dtrTemHead("LTC_SUBDESC").ToString = "Care" Then
+                    ElseIf drHead("LTC_SUBDESC").ToString = "Care" Then
                         ' The widths of 50% and 49% put two boxes on each line. The <br> after
                         ' Secured starts the second line.
                         str.AppendLine("<label style='display: inline-block; margin-bottom:3px;width: 50%;'>")
@@ -175,7 +175,7 @@ Partial Class NS_LinesAndTubesCare
                         str.AppendLine("<label style='display: inline-block; margin-bottom:3px;width: 50%;'>")
                         str.AppendLine("<input type='checkbox' id='chk_Removed' style='margin-right:5px; '")
                         str.AppendLine("" & IIf(dtTempDrainTubes.Rows(0).Item("LDC_CAREREMOVED").ToString = "Y", "checked", "") & ">Removed</label>")
-                    ElseIf dtrTemHead("LTC_SUBDESC").ToString = "Other" Then
+                    ElseIf drHead("LTC_SUBDESC").ToString = "Other" Then
                         str.AppendLine("<textarea id='txt_Others' name='txt_Other' rows='4' cols='90' style='max-width:98%;'")
                         ' The stored remarks are trimmed and then encoded. The text is placed
                         ' directly after ">" so no whitespace is added before it inside the

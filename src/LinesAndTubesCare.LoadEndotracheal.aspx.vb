@@ -17,11 +17,11 @@ Partial Class NS_LinesAndTubesCare
     ''' </summary>
     Public Sub LoadEndotrachealTubeCare(ByVal SerialNo As String)
         Dim sb As New System.Text.StringBuilder()
-        Dim ds As New DataTable
+        Dim dtHeadlines As New DataTable
         Dim dt As New DataTable
         Try
 
-            Dim objExam As New LinesAndTubesCareBLL
+            Dim objLinesAndTubesCareBLL As New LinesAndTubesCareBLL
             sb.Append("")
             ' Cleared first so an earlier form is not left on screen when this load finds no row
             ' or fails.
@@ -30,7 +30,7 @@ Partial Class NS_LinesAndTubesCare
             ' Only the first row is read. Every column named below must be in this result, because
             ' a missing column makes the lookup throw and the whole form is then skipped by the
             ' catch.
-            dt = objExam.GetEndotrachealTubeCare(SerialNo, "")
+            dt = objLinesAndTubesCareBLL.GetEndotrachealTubeCare(SerialNo, "")
             If dt.Rows.Count > 0 Then
                 ' This must run before GetLeftHeadlines, which takes the selected item's text.
                 ' Setting a value that is not in the list throws, which ends the load through the
@@ -45,11 +45,11 @@ Partial Class NS_LinesAndTubesCare
                 ' The returned rows decide which sections appear and in what order. Each section
                 ' is matched below on its exact LTC_SUBDESC text, which is case-sensitive. A
                 ' headline with no matching branch gets an empty value cell.
-                ds = objExam.GetLeftHeadlines(hidSelectedText.Value, ddlActivity.SelectedItem.Text)
+                dtHeadlines = objLinesAndTubesCareBLL.GetLeftHeadlines(hidSelectedText.Value, ddlActivity.SelectedItem.Text)
                 ' The fixed layout makes the 20% label column hold its width whatever the content
                 ' length.
                 sb.AppendLine("<table border=1 style='table-layout:fixed; overflow:scroll; border-collapse:collapse; width:100%;'>")
-                For Each dr As DataRow In ds.Rows
+                For Each dr As DataRow In dtHeadlines.Rows
                     ' Check condition for headline text
                     sb.AppendLine("<tr><td style='width:20%;padding:5px; vertical-align:middle;'>" & System.Web.HttpUtility.HtmlEncode(dr("LTC_SUBDESC").ToString) & "</td>")
                     sb.AppendLine("<td style='padding:5px;'>")

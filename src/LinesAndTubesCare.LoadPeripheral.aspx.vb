@@ -24,13 +24,13 @@ Partial Public Class NS_LinesAndTubesCare
         Dim dtView As New DataTable
         Dim dRow As DataRow
 
-        Dim _exe As New LinesAndTubesCareBLL
+        Dim _linesAndTubesBLL As New LinesAndTubesCareBLL
         Try
             StrGrid.Append("")
             ' Cleared first so that a form from an earlier record never stays on screen when this
             ' lookup returns no rows or throws.
             DivFormView.InnerHtml = ""
-            dtView = _exe.GetPeripheralLines(SerialNo, "")
+            dtView = _linesAndTubesBLL.GetPeripheralLines(SerialNo, "")
             ' Every value below is read from the first row only. Any further rows are ignored.
             If dtView.Rows.Count > 0 Then
                 ' This must run before GetLeftHeadlines, which reads
@@ -44,7 +44,7 @@ Partial Public Class NS_LinesAndTubesCare
                 End If
                 ' The headline rows drive the layout. A row whose LTC_SUBDESC matches none of the
                 ' labels below still gets a table row, but with an empty value cell.
-                dtHead = _exe.GetLeftHeadlines(hidSelectedText.Value, ddlActivity.SelectedItem.Text)
+                dtHead = _linesAndTubesBLL.GetLeftHeadlines(hidSelectedText.Value, ddlActivity.SelectedItem.Text)
                 StrGrid.AppendLine("<table border=1 style='table-layout:fixed; overflow:scroll; border-collapse:collapse; width:100%;'>")
 
 

@@ -21,7 +21,7 @@ Partial Class NS_LinesAndTubesCare
 
     Public Sub LoadUrinaryCathetral(ByVal SerialNo As String)
         Dim sb As New StringBuilder
-        Dim dtGIrdData As New DataTable
+        Dim dtHeadlines As New DataTable
         Dim dtData As New DataTable
         Dim vBll As New LinesAndTubesCareBLL
         Try
@@ -43,9 +43,9 @@ Partial Class NS_LinesAndTubesCare
                 ' Each headline row becomes one table row, in the order returned. A headline whose
                 ' LTC_SUBDESC matches none of the branches below still gets a row, with an empty
                 ' input cell.
-                dtGIrdData = vBll.GetLeftHeadlines(Me.hidSelectedText.Value, Me.ddlActivity.SelectedItem.Text)
+                dtHeadlines = vBll.GetLeftHeadlines(Me.hidSelectedText.Value, Me.ddlActivity.SelectedItem.Text)
                 sb.AppendLine("<table border=1 style='table-layout:fixed; overflow:scroll; border-collapse:collapse; width:100%;'>")
-                For Each dr As DataRow In dtGIrdData.Rows
+                For Each dr As DataRow In dtHeadlines.Rows
                     ' Headline text comes from data and is HTML-encoded before it is written into
                     ' the cell.
                     sb.AppendLine("<tr><td style='width:20%;padding:5px; vertical-align:middle;'>" & HttpUtility.HtmlEncode(dr("LTC_SUBDESC").ToString()) & "</td>")

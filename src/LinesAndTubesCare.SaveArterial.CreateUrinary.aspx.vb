@@ -18,9 +18,9 @@ Partial Public Class NS_LinesAndTubesCare
 
     <WebMethod>
     Public Shared Function SaveArterialLines(paramData As Dictionary(Of String, String)) As Dictionary(Of String, String)
-        Dim arrDictParams As New Dictionary(Of String, String)
+        Dim dictResult As New Dictionary(Of String, String)
         Dim objLineDto As ArterialLineDto = New ArterialLineDto()
-        Dim objltNbl As LinesAndTubesCareBLL = New LinesAndTubesCareBLL()
+        Dim objLinesAndTubesCareBLL As LinesAndTubesCareBLL = New LinesAndTubesCareBLL()
         Dim objGen As GenFunction = New GenFunction()
         Dim dtm As DateTime
         Dim FormSlno As String = "", LcnSlno As String = "", FName As String = ""
@@ -30,51 +30,51 @@ Partial Public Class NS_LinesAndTubesCare
             With objLineDto
                 If paramData("_ActivityDate").Trim() <> "" Then
                     If Not (objGen.ConvertToDate(paramData("_ActivityDate").Trim(), dtm, "dd/MM/yyyy hh:mm:ss tt")) Then
-                        arrDictParams.Add("STATUS", "Format")
-                        Return arrDictParams
+                        dictResult.Add("STATUS", "Format")
+                        Return dictResult
                     Else
                         .ActivityDate = dtm
                         .DateRqd = "Y"
                         If dtm > DateTime.Now Then
-                            arrDictParams.Add("STATUS", "Compare")
-                            Return arrDictParams
+                            dictResult.Add("STATUS", "Compare")
+                            Return dictResult
                         ElseIf paramData("_Activity") <> "A" Then
 
-                            dtAct = objltNbl.GetActivityDates("AL", paramData("LcnSlno"))
+                            dtAct = objLinesAndTubesCareBLL.GetActivityDates("AL", paramData("LcnSlno"))
                             If dtAct.Rows.Count > 0 Then
                                 For Each drow As DataRow In dtAct.Rows
 
                                     If paramData("_Activity") = "M" Then      'Checking Monitoring condition
                                         If drow("LAC_ACTIVITY").ToString() = "A" And (Not IsDBNull(drow("ActivityDate"))) Then
                                             If drow("ActivityDate").CompareTo(dtm) > 0 Then
-                                                arrDictParams.Add("STATUS", "Monitoring")
-                                                Return arrDictParams
+                                                dictResult.Add("STATUS", "Monitoring")
+                                                Return dictResult
                                             End If
                                         End If
                                     ElseIf paramData("_Activity") = "D" Then   'Checking Discontinue condition
                                         If drow("LAC_ACTIVITY").ToString() = "M" And (Not IsDBNull(drow("ActivityDate"))) Then
                                             If drow("ActivityDate").CompareTo(dtm) > 0 Then
-                                                arrDictParams.Add("STATUS", "Discontinue")
-                                                Return arrDictParams
+                                                dictResult.Add("STATUS", "Discontinue")
+                                                Return dictResult
                                             End If
                                         End If
                                         If drow("LAC_ACTIVITY").ToString() = "A" And (Not IsDBNull(drow("ActivityDate"))) Then
                                             If drow("ActivityDate").CompareTo(dtm) > 0 Then
-                                                arrDictParams.Add("STATUS", "Discontinue")
-                                                Return arrDictParams
+                                                dictResult.Add("STATUS", "Discontinue")
+                                                Return dictResult
                                             End If
                                         End If
                                     ElseIf paramData("_Activity") = "R" Then   'Checking removal condition
                                         If drow("LAC_ACTIVITY").ToString() = "D" And (Not IsDBNull(drow("ActivityDate"))) Then
                                             If drow("ActivityDate").CompareTo(dtm) > 0 Then
-                                                arrDictParams.Add("STATUS", "Removal")
-                                                Return arrDictParams
+                                                dictResult.Add("STATUS", "Removal")
+                                                Return dictResult
                                             End If
                                         End If
                                         If drow("LAC_ACTIVITY").ToString() = "M" And (Not IsDBNull(drow("ActivityDate"))) Then
                                             If drow("ActivityDate").CompareTo(dtm) > 0 Then
-                                                arrDictParams.Add("STATUS", "Removal")
-                                                Return arrDictParams
+                                                dictResult.Add("STATUS", "Removal")
+                                                Return dictResult
                                             End If
                                         End If
                                     End If
@@ -128,9 +128,9 @@ Partial Public Class NS_LinesAndTubesCare
                 .SlnoInsertion = paramData("InsertionSlno")
                 FormSlno = paramData("FormSlno")
                 LcnSlno = paramData("LcnSlno")
-                Dim InPatientBLL As InPatientBLL = New InPatientBLL()
+                Dim objInPatientBLL As InPatientBLL = New InPatientBLL()
                 Dim dtBedCode As DataTable = New DataTable()
-                dtBedCode = InPatientBLL.GetPatientBedCode(paramData("IpNo"))
+                dtBedCode = objInPatientBLL.GetPatientBedCode(paramData("IpNo"))
                 If dtBedCode.Rows.Count > 0 Then
                     .BedCode = dtBedCode.Rows(0)("BD_CODE")
                 Else
@@ -139,18 +139,18 @@ Partial Public Class NS_LinesAndTubesCare
                 FName = paramData("FormName")
 
             End With
-            Dim valString As String
-            valString = objltNbl.SaveArterialLine(objLineDto, FormSlno, LcnSlno, FName)
-            If valString <> "" Then
-                arrDictParams.Add("STATUS", valString)
+            Dim strMsg As String
+            strMsg = objLinesAndTubesCareBLL.SaveArterialLine(objLineDto, FormSlno, LcnSlno, FName)
+            If strMsg <> "" Then
+                dictResult.Add("STATUS", strMsg)
             Else
-                arrDictParams.Add("STATUS", "0")
+                dictResult.Add("STATUS", "0")
             End If
-            Return arrDictParams
+            Return dictResult
         Catch ex As Exception
             objGen.AddToLogFile("Method Name : " & System.Reflection.MethodBase.GetCurrentMethod().Name & " , Exception Name: " & ex.Message & " Exception Source : " & ex.Source, ex, "", "")
-            arrDictParams.Add("STATUS", ex.Message)
-            Return arrDictParams
+            dictResult.Add("STATUS", ex.Message)
+            Return dictResult
         End Try
 
     End Function
@@ -166,14 +166,14 @@ Partial Public Class NS_LinesAndTubesCare
             dt = ltc.GetLeftHeadlines(hidSelectedText.Value, ddlActivity.SelectedItem.Text)
             If dt.Rows.Count > 0 Then
                 sb.AppendLine("<table border=1 style='table-layout:fixed; overflow:scroll; border-collapse:collapse; width:100%;'>")
-                For Each drTest As DataRow In dt.Rows
-                    sb.AppendLine("<tr><td style='width:20%;padding:5px; vertical-align:middle;'>" + drTest("LTC_SUBDESC").ToString() + "</td>")
+                For Each drHead As DataRow In dt.Rows
+                    sb.AppendLine("<tr><td style='width:20%;padding:5px; vertical-align:middle;'>" + drHead("LTC_SUBDESC").ToString() + "</td>")
                     sb.AppendLine("<td style='padding:5px;'>")
-                    If drTest("LTC_SUBDESC").ToString() = "Activity date and time" Then
+                    If drHead("LTC_SUBDESC").ToString() = "Activity date and time" Then
 
                         sb.AppendLine("<input type='Text' id='txt_InsertDt' placeholder='dd/mm/yyyy hh:mm am/pm' value='" + System.DateTime.Now.ToString("dd/MM/yyyy hh:mm:ss tt") + "' class='txtBox' readonly>")
 
-                    ElseIf drTest("LTC_SUBDESC").ToString() = "Size" Then
+                    ElseIf drHead("LTC_SUBDESC").ToString() = "Size" Then
 
                         sb.AppendLine("<label style='display: inline-block; margin-bottom:3px;width: 12%;'>")
                         sb.AppendLine("<input type='checkbox' value='5F' id='chk_5F' style='margin-right:5px; '>5F</label>")
@@ -197,7 +197,7 @@ Partial Public Class NS_LinesAndTubesCare
                         sb.AppendLine("<input type='checkbox' value='22F' id='chk_22F' style='margin-right:5px; '>22F</label>")
                         sb.AppendLine("<label style='display: inline-block; margin-bottom:3px;width: 12%;'>")
                         sb.AppendLine("<input type='checkbox' value='24F' id='chk_24F' style='margin-right:5px; '>24F</label>")
-                    ElseIf drTest("LTC_SUBDESC").ToString() = "Type of catheter" Then
+                    ElseIf drHead("LTC_SUBDESC").ToString() = "Type of catheter" Then
                         sb.AppendLine("<label style='display: inline-block; margin-bottom:3px;width: 50%;'>")
                         sb.AppendLine("<input type='checkbox' value='Foley' id='chk_Foley' style='margin-right:5px; '>Foley’s catheter</label>")
                         sb.AppendLine("<label style='display: inline-block; margin-bottom:3px;width: 49%;'>")
@@ -206,14 +206,14 @@ Partial Public Class NS_LinesAndTubesCare
                         sb.AppendLine("<input type='checkbox' value='SiliconCoated' id='chk_SC' style='margin-right:5px; '>Silicon coated</label>")
                         sb.AppendLine("<label style='display: inline-block; margin-bottom:3px;width: 49%;'>")
                         sb.AppendLine("<input type='checkbox' value='Rubber' id='chk_Rubber' style='margin-right:5px; '>Plain rubber catheter</label>")
-                    ElseIf drTest("LTC_SUBDESC").ToString() = "Lumen" Then
+                    ElseIf drHead("LTC_SUBDESC").ToString() = "Lumen" Then
                         sb.AppendLine("<label style='display: inline-block; margin-bottom:3px;width: 20%;'>")
                         sb.AppendLine("<input type='checkbox' value='Single' id='chk_Single' style='margin-right:5px; '>Single</label>")
                         sb.AppendLine("<label style='display: inline-block; margin-bottom:3px;width: 20%;'>")
                         sb.AppendLine("<input type='checkbox' value='Double' id='chk_Double' style='margin-right:5px; '>Double</label>")
                         sb.AppendLine("<label style='display: inline-block; margin-bottom:3px;width: 20%;'>")
                         sb.AppendLine("<input type='checkbox' value='Triple' id='chk_Triple' style='margin-right:5px; '>Triple</label>")
-                    ElseIf drTest("LTC_SUBDESC").ToString() = "Care" Then
+                    ElseIf drHead("LTC_SUBDESC").ToString() = "Care" Then
                         sb.AppendLine("<label style='display: inline-block; margin-bottom:3px;'>")
                         sb.AppendLine("<input type='checkbox' value='Aseptic' id='chk_Aseptic' style='margin-right:5px; '>Strict aseptic technique followed</label><br>")
                         sb.AppendLine("<label style='display: inline-block; margin-bottom:3px;'>")
@@ -242,7 +242,7 @@ Partial Public Class NS_LinesAndTubesCare
                         sb.AppendLine("<label style='display: inline-block; margin-bottom:3px;'>")
                         sb.AppendLine("<input type='checkbox' value='DrainUrine' id='chk_DrainUrine' style='margin-right:5px; '>Drain of urine noted at inflated ")
                         sb.AppendLine("balloon</label><br>")
-                    ElseIf drTest("LTC_SUBDESC").ToString() = "Reason for Removal" Then
+                    ElseIf drHead("LTC_SUBDESC").ToString() = "Reason for Removal" Then
                         sb.AppendLine("<label style='display: inline-block; margin-bottom:3px;'>")
                         sb.AppendLine("<input type='checkbox' value='DocOrder' id='chk_DocOrder' style='margin-right:5px; '>Doctors order</label><br>")
                         sb.AppendLine("<label style='display: inline-block; margin-bottom:3px;'>")
@@ -258,9 +258,9 @@ Partial Public Class NS_LinesAndTubesCare
                         sb.AppendLine("<label style='display: inline-block; margin-bottom:3px;'>")
                         sb.AppendLine("<input type='checkbox' value='RemovedBefore' id='chk_RemovedBefore' style='margin-right:5px; '>Removed before 48 hours of post ")
                         sb.AppendLine("OP</label><br>")
-                    ElseIf drTest("LTC_SUBDESC").ToString() = "Others" Then
+                    ElseIf drHead("LTC_SUBDESC").ToString() = "Others" Then
                         sb.AppendLine("<textarea id='txt_Others' name='txt_Other' rows='4' cols='90' style='max-width:98%;'></textarea>")
-                    ElseIf drTest("LTC_SUBDESC").ToString() = "Activity done by" Then
+                    ElseIf drHead("LTC_SUBDESC").ToString() = "Activity done by" Then
                         sb.AppendLine("<label style='display: inline-block; margin-bottom:3px;'>")
                         sb.AppendLine("<input type='radio' id='rad_Dr' name='rad_User' value='D' style='margin-right:5px;' ")
                         sb.AppendLine(IIf(Not (ddlActivity.SelectedValue = "M"), "checked", "") & ">Doctor</label>&nbsp;&nbsp;&nbsp;")

@@ -186,7 +186,7 @@ Partial Class NS_LinesAndTubesCare
     Protected Sub rptr_History_ItemDataBound(ByVal sender As System.Object, ByVal e As System.Web.UI.WebControls.RepeaterItemEventArgs) Handles rptr_History.ItemDataBound
         Try
             Dim strSelnode As String = ""
-            Dim strInsertUrine As String = ""
+            Dim strActivity As String = ""
             strSelnode = Me.hidSelectedNode.Value
             If e.Item.ItemType = ListItemType.Header Then
                 If strSelnode = "PL" Or strSelnode = "AL" Or strSelnode = "CVL" Or strSelnode = "ETC" Or strSelnode = "NOT" Then
@@ -206,8 +206,8 @@ Partial Class NS_LinesAndTubesCare
                     CType(e.Item.FindControl("td_Type"), HtmlTableCell).Visible = True
                     CType(e.Item.FindControl("td_Site"), HtmlTableCell).Visible = False
                 End If
-                strInsertUrine = CType(e.Item.FindControl("tdActivity"), HtmlTableCell).InnerText.Trim
-                If strInsertUrine = "Insertion" Or strInsertUrine = "Assisted for Insertion" Then
+                strActivity = CType(e.Item.FindControl("tdActivity"), HtmlTableCell).InnerText.Trim
+                If strActivity = "Insertion" Or strActivity = "Assisted for Insertion" Then
 
                     CType(e.Item.FindControl("imgRemoval"), ImageButton).Visible = True
                     CType(e.Item.FindControl("imgDiscontinue"), ImageButton).Visible = True

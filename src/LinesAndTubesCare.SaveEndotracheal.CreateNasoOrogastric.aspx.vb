@@ -18,7 +18,7 @@ Partial Class NS_LinesAndTubesCare
         Dim _linesAndTubesCare As New EndotrachealTubeCareDto
         Dim _linesAndTubesCareBLL As New LinesAndTubesCareBLL
         Dim _genFun As New GenFunction
-        Dim ds As New DataTable
+        Dim dtActivityDates As New DataTable
         Dim frmSlno As String = "", lcnSlno As String = "", frmName As String = ""
         Try
             With _linesAndTubesCare
@@ -41,10 +41,10 @@ Partial Class NS_LinesAndTubesCare
 
                         If paramData.Item("_Activity") <> "A" Then
 
-                            ds = _linesAndTubesCareBLL.GetActivityDates("ETC", paramData.Item("LcnSlno"))
+                            dtActivityDates = _linesAndTubesCareBLL.GetActivityDates("ETC", paramData.Item("LcnSlno"))
 
-                            If (ds.Rows.Count > 0) Then
-                                For Each row As DataRow In ds.Rows
+                            If (dtActivityDates.Rows.Count > 0) Then
+                                For Each row As DataRow In dtActivityDates.Rows
                                     If (paramData.Item("_Activity") = "M") Then
                                         If row("LEC_ACTIVITY").ToString() = "A" And Not IsDBNull(row("ActivityDate")) Then
                                             If (row("ActivityDate").CompareTo(_activityDate) > 0) Then

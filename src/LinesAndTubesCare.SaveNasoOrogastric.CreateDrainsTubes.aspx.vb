@@ -21,9 +21,9 @@ Partial Public Class NS_LinesAndTubesCare
     ''' </summary>
     <System.Web.Services.WebMethod()> _
     Public Shared Function SaveNasoOrogastricTube(ByVal paramData As System.Collections.Generic.Dictionary(Of String, String)) As System.Collections.Generic.Dictionary(Of String, String)
-        Dim dtResult As New Dictionary(Of String, String)
+        Dim dictResult As New Dictionary(Of String, String)
         Dim NasoOrogastricTubeDet As New Cylaza.Sysatro.CAS.Core.NasoOrogastricTubeDto
-        Dim oLnT As New Cylaza.Sysatro.CAS.Domain.LinesAndTubesCareBLL
+        Dim objLinesAndTubesCareBLL As New Cylaza.Sysatro.CAS.Domain.LinesAndTubesCareBLL
         Dim gFun As New GenFunction
         Dim strFormSlNo As String = "", strLnCSlNo As String = ""
         Dim strFormName As String = ""
@@ -33,50 +33,50 @@ Partial Public Class NS_LinesAndTubesCare
             With NasoOrogastricTubeDet
                 If paramData("_ActivityDate").Trim() <> "" Then
                     If Not gFun.ConvertToDate(paramData("_ActivityDate").Trim(), conDate, "dd/MM/yyyy hh:mm:ss tt") Then
-                        dtResult.Add("STATUS", "Format")
-                        Return dtResult
+                        dictResult.Add("STATUS", "Format")
+                        Return dictResult
                     End If
                     .ActivityDate = conDate
                     .DateRqd = "Y"
                     'if date is greather than current datetime, show msg as invalid datetime 
                     If Date.Compare(conDate, DateTime.Now) > 0 Then
-                        dtResult.Add("STATUS", "Compare")
-                        Return dtResult
+                        dictResult.Add("STATUS", "Compare")
+                        Return dictResult
                     End If
                     If paramData("_Activity") <> "A" Then
                         'They should get a warning if they are coming back and placing an earlier date that conflicts with the dates of the previous activity
-                        dtActivityDate = oLnT.GetActivityDates("NOT", paramData("LcnSlno"))
+                        dtActivityDate = objLinesAndTubesCareBLL.GetActivityDates("NOT", paramData("LcnSlno"))
                         If dtActivityDate.Rows.Count > 0 Then
                             For Each dr As DataRow In dtActivityDate.Rows
                                 If paramData("_Activity") = "M" And dr("LNC_ACTIVITY").ToString() = "A" And Not IsDBNull(dr("ActivityDate")) Then
                                     If dr("ActivityDate").CompareTo(conDate) > 0 Then
-                                        dtResult.Add("STATUS", "Monitoring")
-                                        Return dtResult
+                                        dictResult.Add("STATUS", "Monitoring")
+                                        Return dictResult
                                     End If
                                 End If
                                 If paramData("_Activity") = "D" Then
                                     If dr("LNC_ACTIVITY").ToString() = "M" And Not IsDBNull(dr("ActivityDate")) Then
                                         If dr("ActivityDate").CompareTo(conDate) > 0 Then
-                                            dtResult.Add("STATUS", "Discontinue")
-                                            Return dtResult
+                                            dictResult.Add("STATUS", "Discontinue")
+                                            Return dictResult
                                         End If
                                     ElseIf dr("LNC_ACTIVITY").ToString() = "A" And Not IsDBNull(dr("ActivityDate")) Then
                                         If dr("ActivityDate").CompareTo(conDate) > 0 Then
-                                            dtResult.Add("STATUS", "Discontinue")
-                                            Return dtResult
+                                            dictResult.Add("STATUS", "Discontinue")
+                                            Return dictResult
                                         End If
                                     End If
                                 End If
                                 If paramData("_Activity") = "R" Then
                                     If dr("LNC_ACTIVITY").ToString() = "D" And Not IsDBNull(dr("ActivityDate")) Then
                                         If dr("ActivityDate").CompareTo(conDate) > 0 Then
-                                            dtResult.Add("STATUS", "Removal")
-                                            Return dtResult
+                                            dictResult.Add("STATUS", "Removal")
+                                            Return dictResult
                                         End If
                                     ElseIf dr("LNC_ACTIVITY").ToString() = "M" And Not IsDBNull(dr("ActivityDate")) Then
                                         If dr("ActivityDate").CompareTo(conDate) > 0 Then
-                                            dtResult.Add("STATUS", "Removal")
-                                            Return dtResult
+                                            dictResult.Add("STATUS", "Removal")
+                                            Return dictResult
                                         End If
                                     End If
                                 End If
@@ -123,10 +123,10 @@ Partial Public Class NS_LinesAndTubesCare
                 strFormSlNo = paramData("FormSlno")
                 strLnCSlNo = paramData("LcnSlno")
 
-                Dim gIPd As New Cylaza.Sysatro.CAS.Domain.InPatientBLL
+                Dim objInPatientBLL As New Cylaza.Sysatro.CAS.Domain.InPatientBLL
                 Dim dtBed As New DataTable
 
-                dtBed = gIPd.GetPatientBedCode(paramData("IpNo"))
+                dtBed = objInPatientBLL.GetPatientBedCode(paramData("IpNo"))
                 If dtBed.Rows.Count > 0 Then
                     .BedCode = dtBed.Rows(0)("BD_CODE")
                 Else
@@ -137,17 +137,17 @@ Partial Public Class NS_LinesAndTubesCare
 
 
 
-            Dim qryStr = oLnT.SaveNasoOrogastricTube(NasoOrogastricTubeDet, strFormSlNo, strLnCSlNo, strFormName)
-            If qryStr <> "" Then
-                dtResult.Add("STATUS", qryStr)
+            Dim strMsg = objLinesAndTubesCareBLL.SaveNasoOrogastricTube(NasoOrogastricTubeDet, strFormSlNo, strLnCSlNo, strFormName)
+            If strMsg <> "" Then
+                dictResult.Add("STATUS", strMsg)
             Else
-                dtResult.Add("STATUS", "0")
+                dictResult.Add("STATUS", "0")
             End If
-            Return dtResult
+            Return dictResult
         Catch ex As Exception
             gFun.AddToLogFile("Method Name : " + System.Reflection.MethodBase.GetCurrentMethod().Name + " , Exception Name: " + ex.Message + " Exception Source : " + ex.Source, ex, "", "")
-            dtResult.Add("STATUS", ex.Message)
-            Return dtResult
+            dictResult.Add("STATUS", ex.Message)
+            Return dictResult
         End Try
 
     End Function
@@ -158,11 +158,11 @@ Partial Public Class NS_LinesAndTubesCare
     Public Sub Create_DrainsTubes()
         Dim sb As New System.Text.StringBuilder()
         Dim dtHeadlines As New DataTable
-        Dim oLnT As New Cylaza.Sysatro.CAS.Domain.LinesAndTubesCareBLL
+        Dim objLinesAndTubesCareBLL As New Cylaza.Sysatro.CAS.Domain.LinesAndTubesCareBLL
         Try
             sb.Append("")
             DivFormView.InnerHtml = ""
-            dtHeadlines = oLnT.GetLeftHeadlines(hidSelectedText.Value, ddlActivity.SelectedItem.Text)
+            dtHeadlines = objLinesAndTubesCareBLL.GetLeftHeadlines(hidSelectedText.Value, ddlActivity.SelectedItem.Text)
             If dtHeadlines.Rows.Count > 0 Then
                 sb.AppendLine("<table border=1 style='table-layout:fixed; overflow:scroll; border-collapse:collapse; width:100%;'>")
                 For Each dr As DataRow In dtHeadlines.Rows

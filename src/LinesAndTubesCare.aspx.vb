@@ -186,7 +186,7 @@ Partial Public Class NS_LinesAndTubesCare
     Protected Sub ddlActivity_SelectedIndexChanged(sender As Object, e As EventArgs) Handles ddlActivity.SelectedIndexChanged
         Try
             Dim _LnTbl As New LinesAndTubesCareBLL
-            Dim _History As Integer = 0
+            Dim _HistoryCount As Integer = 0
             ' Cleared before any branch so no form serial from the previous activity survives into
             ' the new one.
             hidFormSlno.Value = ""
@@ -195,8 +195,8 @@ Partial Public Class NS_LinesAndTubesCare
             ' history with flag "Y". An empty hidLcnSlno skips the check, so a new line is never
             ' blocked.
             If ddlActivity.SelectedValue <> "I" And ddlActivity.SelectedValue <> "A" And hidLcnSlno.Value <> "" Then
-                _History = _LnTbl.GetHistoryCount(hidSelectedNode.Value, Request("Pt_No"), Request("IpNo"), Request("DoCode"), "Y", hidLcnSlno.Value, ddlActivity.SelectedValue)
-                If _History > 0 Then
+                _HistoryCount = _LnTbl.GetHistoryCount(hidSelectedNode.Value, Request("Pt_No"), Request("IpNo"), Request("DoCode"), "Y", hidLcnSlno.Value, ddlActivity.SelectedValue)
+                If _HistoryCount > 0 Then
                     If ddlActivity.SelectedValue = "M" Then
                         ' Only "M", "D" and "R" have a warning text. Any other code blocked by
                         ' history is reset silently.
