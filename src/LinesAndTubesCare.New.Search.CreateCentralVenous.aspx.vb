@@ -41,7 +41,7 @@ Partial Public Class NS_LinesAndTubesCare
             ' Disabled on the client, so the page cannot start a second new entry while one is
             ' open.
             RunScript("$('#btnNew').attr('disabled', true);")
-            'Hide the Node List
+            'Keep the chosen node selected in the tree
             DisplayNodeSelection()
             btnSave.Disabled = False
             ViewButton.Disabled = False
