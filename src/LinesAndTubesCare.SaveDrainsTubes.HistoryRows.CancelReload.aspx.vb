@@ -46,7 +46,7 @@ Partial Class NS_LinesAndTubesCare
                     If paramData("_Activity") <> "A" Then
 
 
-                        dtActivity = bllLinesAndTubesCare.GetActivityDates("DT", (paramData("LcnSlno")))
+                        dtActivity = bllLinesAndTubesCare.GetActivityDates("DT", paramData("LcnSlno"))
 
                         If dtActivity.Rows.Count > 0 Then
 
@@ -143,22 +143,22 @@ Partial Class NS_LinesAndTubesCare
                 .Other = paramData("Other").Replace("'", "''")
 
                 .UserMode = paramData("UserMode").ToString()
-                .PatNo = (paramData("PatNo"))
-                .UsCode = (paramData("_UsCode"))
-                .IpNo = (paramData("IpNo"))
-                .DoCode = (paramData("_DoCode"))
-                .SlnoInsertion = (paramData("InsertionSlno"))
+                .PatNo = paramData("PatNo")
+                .UsCode = paramData("_UsCode")
+                .IpNo = paramData("IpNo")
+                .DoCode = paramData("_DoCode")
+                .SlnoInsertion = paramData("InsertionSlno")
                 strFormSlno = paramData("FormSlno")
                 strLcnSlno = paramData("LcnSlno")
                 bllPatient = New InPatientBLL
-                dtPatientDetl = bllPatient.GetPatientBedCode((paramData("IpNo")))
+                dtPatientDetl = bllPatient.GetPatientBedCode(paramData("IpNo"))
                 If dtPatientDetl.Rows.Count > 0 Then
                     .BedCode = dtPatientDetl.Rows(0)("BD_CODE").ToString()
                 Else
                     .BedCode = ""
                 End If
 
-                strFormName = (paramData("FormName"))
+                strFormName = paramData("FormName")
             End With
             Dim strMsg As String
             strMsg = bllLinesAndTubesCare.SaveDrainsTubes(dtls, strFormSlno, strLcnSlno, strFormName)
@@ -173,8 +173,6 @@ Partial Class NS_LinesAndTubesCare
         Catch ex As Exception
             _genFun.AddToLogFile("Method Name : " & System.Reflection.MethodBase.GetCurrentMethod().Name & " , Exception Name: " & ex.Message & " Exception Source : " & ex.Source, ex, "", "")
             dic.Add("STATUS", ex.Message)
-        Finally
-
         End Try
 
         Return dic
